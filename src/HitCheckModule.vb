@@ -9,8 +9,6 @@ Module HitCheckModule
         If vFadeFlag <> 0 Then Exit Sub
         Dim fSX, fSY, fSW, fSH As Double
         Dim fEX, fEY, fEW, fEH As Double
-        Dim fHit As Integer
-        Dim fExID As Integer
         For I = 0 To 499
             If oShot(I) IsNot Nothing Then
                 With oShot(I)
@@ -41,46 +39,7 @@ Module HitCheckModule
                             ' The enemy is removed only once it reports Break = 1. Until then,
                             ' hits only add damage.
                             If oEnemy(J).Break = 1 Then
-                                Select Case oEnemy(J).EnemyType
-                                    Case 0
-                                        '雑魚を消滅
-                                        vEnemyHitDown += 1
-                                        '得点
-                                        ScoreGain(10, 1)
-                                        'ケージ
-                                        If oFighter IsNot Nothing Then
-                                            oFighter.LaserGain(5)
-                                        End If
-                                        '爆発
-                                        fExID = GetExplodeID()
-                                        If fExID <> -1 Then
-                                            oExplode(fExID) = New Explode(oEnemy(J).X, oEnemy(J).Y)
-                                        End If
-                                    Case 1, 2
-                                        fHit = oEnemy(J).EnemyType
-                                        If oEnemy(J).EnemyType = 1 Then
-                                            '敵を消滅
-                                            vEnemyHitDown += 1
-                                            '得点
-                                            ScoreGain(100, 1)
-                                            '爆発
-                                            fExID = GetExplodeID()
-                                            If fExID <> -1 Then
-                                                ' The explosion is placed 18 left of and 18 above
-                                                ' the enemy centre. BossExplode below is given the
-                                                ' centre itself.
-                                                oExplode(fExID) = New Explode(oEnemy(J).X + oEnemy(J).Width / 2 - 18, oEnemy(J).Y + oEnemy(J).Height / 2 - 18)
-                                            End If
-                                        Else
-                                            'オオアリの波の爆発
-                                            EMPlay(hsHitBoss, 1)
-                                            oBossExplode = New BossExplode(oEnemy(J).X + (oEnemy(J).Width / 2), oEnemy(J).Y + (oEnemy(J).Height / 2))
-                                        End If
-                                        If oFighter IsNot Nothing Then
-                                            oFighter.LaserGain(100)
-                                        End If
-                                End Select
-                                oEnemy(J) = Nothing
+                                EnemyBreak(J)
                             End If
                             ' A shot stops at its first enemy, even when it survives. This also
                             ' keeps the loop from reading oShot(I) after it was cleared.
@@ -93,6 +52,53 @@ Module HitCheckModule
         ' Player collisions run after shots, so an enemy destroyed this frame can no longer touch
         ' the ship.
         HitCheckPlayer()
+    End Sub
+    '---------------------------------
+    '       壊れた敵の消滅
+    '---------------------------------
+    Sub EnemyBreak(ByVal J As Integer)
+        Dim fHit As Integer
+        Dim fExID As Integer
+        Select Case oEnemy(J).EnemyType
+            Case 0
+                '雑魚を消滅
+                vEnemyHitDown += 1
+                '得点
+                ScoreGain(10, 1)
+                'ケージ
+                If oFighter IsNot Nothing Then
+                    oFighter.LaserGain(5)
+                End If
+                '爆発
+                fExID = GetExplodeID()
+                If fExID <> -1 Then
+                    oExplode(fExID) = New Explode(oEnemy(J).X, oEnemy(J).Y)
+                End If
+            Case 1, 2
+                fHit = oEnemy(J).EnemyType
+                If oEnemy(J).EnemyType = 1 Then
+                    '敵を消滅
+                    vEnemyHitDown += 1
+                    '得点
+                    ScoreGain(100, 1)
+                    '爆発
+                    fExID = GetExplodeID()
+                    If fExID <> -1 Then
+                        ' The explosion is placed 18 left of and 18 above
+                        ' the enemy centre. BossExplode below is given the
+                        ' centre itself.
+                        oExplode(fExID) = New Explode(oEnemy(J).X + oEnemy(J).Width / 2 - 18, oEnemy(J).Y + oEnemy(J).Height / 2 - 18)
+                    End If
+                Else
+                    'オオアリの波の爆発
+                    EMPlay(hsHitBoss, 1)
+                    oBossExplode = New BossExplode(oEnemy(J).X + (oEnemy(J).Width / 2), oEnemy(J).Y + (oEnemy(J).Height / 2))
+                End If
+                If oFighter IsNot Nothing Then
+                    oFighter.LaserGain(100)
+                End If
+        End Select
+        oEnemy(J) = Nothing
     End Sub
     '---------------------------------
     '       自機と敵の当たり判定
