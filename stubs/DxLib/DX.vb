@@ -16,6 +16,7 @@ Public Class DX
     Private Shared sBright As New ImageAttributes()
     Private Shared sBrightKeyed As New ImageAttributes()
     Private Shared sGraphs As New List(Of Bitmap)
+    Private Shared sHeld As New HashSet(Of Keys)
     Private Shared sSounds As Integer
     Private Shared sRandom As New Random()
     Private Shared sFont As New Font(FontFamily.GenericMonospace, 12, GraphicsUnit.Pixel)
@@ -50,6 +51,7 @@ Public Class DX
             sWindow.FormBorderStyle = FormBorderStyle.None
             sWindow.Bounds = Screen.PrimaryScreen.Bounds
         End If
+        Application.AddMessageFilter(New KeyFilter())
         sWindow.Show()
         sWindow.Activate()
         Application.DoEvents()
@@ -177,20 +179,18 @@ Public Class DX
 
     Public Shared Function GetJoypadInputState(inputType As Integer) As Integer
         Dim mask As Integer = 0
-        If sWindow Is Nothing Then Return 0
         For i = 0 To sPadKeys.Length - 1
-            If sPadKeys(i) <> Keys.None AndAlso sWindow.Held.Contains(sPadKeys(i)) Then mask = mask Or (1 << i)
+            If sPadKeys(i) <> Keys.None AndAlso sHeld.Contains(sPadKeys(i)) Then mask = mask Or (1 << i)
         Next
         Return mask
     End Function
 
     Public Shared Function CheckHitKey(code As Integer) As Integer
-        If sWindow Is Nothing Then Return 0
         Select Case code
             Case &H1
-                Return If(sWindow.Held.Contains(Keys.Escape), 1, 0)
+                Return If(sHeld.Contains(Keys.Escape), 1, 0)
             Case &H1C
-                Return If(sWindow.Held.Contains(Keys.Return), 1, 0)
+                Return If(sHeld.Contains(Keys.Return), 1, 0)
         End Select
         Return 0
     End Function
@@ -226,40 +226,40 @@ Public Class DX
         Return 0
     End Function
 
-    ' The game window: shows the front buffer stretched to its client area and keeps the keys held.
+    ' The game window: shows the front buffer stretched to its client area.
     Private Class GameWindow
         Inherits Form
 
         Public ReadOnly Front As New Bitmap(640, 480)
-        Public ReadOnly Held As New HashSet(Of Keys)
 
         Public Sub New()
             DoubleBuffered = True
-            KeyPreview = True
             StartPosition = FormStartPosition.CenterScreen
         End Sub
 
-        Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
-            Return True
-        End Function
-
-        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
-            Held.Add(e.KeyCode)
-            MyBase.OnKeyDown(e)
-        End Sub
-
-        Protected Overrides Sub OnKeyUp(e As KeyEventArgs)
-            Held.Remove(e.KeyCode)
-            MyBase.OnKeyUp(e)
-        End Sub
-
         Protected Overrides Sub OnDeactivate(e As EventArgs)
-            Held.Clear()
+            sHeld.Clear()
             MyBase.OnDeactivate(e)
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             e.Graphics.DrawImage(Front, ClientRectangle)
         End Sub
+    End Class
+
+    ' Keeps the keys held from the key messages of all the program's windows, so that a key
+    ' released over a dialog is released for the game too.
+    Private Class KeyFilter
+        Implements IMessageFilter
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            Select Case m.Msg
+                Case &H100, &H104 ' WM_KEYDOWN, WM_SYSKEYDOWN
+                    sHeld.Add(CType(m.WParam.ToInt32(), Keys))
+                Case &H101, &H105 ' WM_KEYUP, WM_SYSKEYUP
+                    sHeld.Remove(CType(m.WParam.ToInt32(), Keys))
+            End Select
+            Return False
+        End Function
     End Class
 End Class
