@@ -1,6 +1,6 @@
 ' Stand-in for the DX Library's .NET wrapper (DxLibDLL.DX), which needs Windows and DirectX.
 ' Only the members that the game calls: it draws into a 640 x 480 back buffer shown in a
-' WinForms window, reads the keyboard as pad 1, and plays no sound.
+' WinForms window, reads the keyboard of the X display as pad 1, and plays no sound.
 Imports System.Drawing.Imaging
 
 Public Class DX
@@ -16,13 +16,38 @@ Public Class DX
     Private Shared sBright As New ImageAttributes()
     Private Shared sBrightKeyed As New ImageAttributes()
     Private Shared sGraphs As New List(Of Bitmap)
-    Private Shared sHeld As New HashSet(Of Keys)
     Private Shared sSounds As Integer
     Private Shared sRandom As New Random()
     Private Shared sFont As New Font(FontFamily.GenericMonospace, 12, GraphicsUnit.Pixel)
 
-    ' Pad bits of GetJoypadInputState(4097), read off the keyboard.
-    Private Shared ReadOnly sPadKeys As Keys() = {Keys.Down, Keys.Left, Keys.Right, Keys.Up, Keys.Z, Keys.X, Keys.C, Keys.A, Keys.S, Keys.D, Keys.Q, Keys.W, Keys.None, Keys.Space}
+    ' Pad bits of GetJoypadInputState(4097), read off the keyboard: the X key symbols of Down,
+    ' Left, Right, Up, Z, X, C, A, S, D, Q, W, (none) and Space.
+    Private Shared ReadOnly sPadKeys As Integer() = {&HFF54, &HFF51, &HFF53, &HFF52, &H7A, &H78, &H63, &H61, &H73, &H64, &H71, &H77, 0, &H20}
+
+    ' As the DX Library does, the keys are read off the keyboard at each call, whether or not
+    ' the program's messages are being handled: from the X server, through a connection of its own.
+    Private Shared sDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XQueryKeymap(display As IntPtr, keys As Byte()) As Integer
+    End Function
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XKeysymToKeycode(display As IntPtr, keysym As IntPtr) As Byte
+    End Function
+
+    ' Whether the key is held now, over any window.
+    Private Shared Function Held(keysym As Integer) As Boolean
+        If sDisplay = IntPtr.Zero OrElse keysym = 0 Then Return False
+        Dim map(31) As Byte
+        XQueryKeymap(sDisplay, map)
+        Dim code As Integer = XKeysymToKeycode(sDisplay, New IntPtr(keysym))
+        Return (map(code \ 8) And (1 << (code Mod 8))) <> 0
+    End Function
 
     Shared Sub New()
         sBrightKeyed.SetColorKey(Color.Black, Color.Black)
@@ -51,7 +76,6 @@ Public Class DX
             sWindow.FormBorderStyle = FormBorderStyle.None
             sWindow.Bounds = Screen.PrimaryScreen.Bounds
         End If
-        Application.AddMessageFilter(New KeyFilter())
         sWindow.Show()
         sWindow.Activate()
         Application.DoEvents()
@@ -180,7 +204,7 @@ Public Class DX
     Public Shared Function GetJoypadInputState(inputType As Integer) As Integer
         Dim mask As Integer = 0
         For i = 0 To sPadKeys.Length - 1
-            If sPadKeys(i) <> Keys.None AndAlso sHeld.Contains(sPadKeys(i)) Then mask = mask Or (1 << i)
+            If Held(sPadKeys(i)) Then mask = mask Or (1 << i)
         Next
         Return mask
     End Function
@@ -188,9 +212,9 @@ Public Class DX
     Public Shared Function CheckHitKey(code As Integer) As Integer
         Select Case code
             Case &H1
-                Return If(sHeld.Contains(Keys.Escape), 1, 0)
+                Return If(Held(&HFF1B), 1, 0) ' Escape
             Case &H1C
-                Return If(sHeld.Contains(Keys.Return), 1, 0)
+                Return If(Held(&HFF0D), 1, 0) ' Return
         End Select
         Return 0
     End Function
@@ -237,29 +261,8 @@ Public Class DX
             StartPosition = FormStartPosition.CenterScreen
         End Sub
 
-        Protected Overrides Sub OnDeactivate(e As EventArgs)
-            sHeld.Clear()
-            MyBase.OnDeactivate(e)
-        End Sub
-
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             e.Graphics.DrawImage(Front, ClientRectangle)
         End Sub
-    End Class
-
-    ' Keeps the keys held from the key messages of all the program's windows, so that a key
-    ' released over a dialog is released for the game too.
-    Private Class KeyFilter
-        Implements IMessageFilter
-
-        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-            Select Case m.Msg
-                Case &H100, &H104 ' WM_KEYDOWN, WM_SYSKEYDOWN
-                    sHeld.Add(CType(m.WParam.ToInt32(), Keys))
-                Case &H101, &H105 ' WM_KEYUP, WM_SYSKEYUP
-                    sHeld.Remove(CType(m.WParam.ToInt32(), Keys))
-            End Select
-            Return False
-        End Function
     End Class
 End Class
