@@ -8,6 +8,7 @@ Public Class FPSCtrl
 
     Private vFpsCnt As Integer
     Private vCnt0T As Integer
+    Private vFlag As Integer
     Dim f(FLAME) As Integer
 
     Dim vAve As Double
@@ -15,7 +16,6 @@ Public Class FPSCtrl
     Public Sub FPS_Wait()
         Dim vCnt1T As Integer
         Dim vWait As Integer
-        Dim vFlag As Integer = 0
 
         If vFpsCnt = 0 Then
             If vFlag = 0 Then vWait = 0 Else vWait = vCnt0T + 1000 - DX.GetNowCount()
@@ -42,6 +42,7 @@ Public Class FPSCtrl
             Next i
             vAve /= FLAME
         End If
+        vFpsCnt = (vFpsCnt + 1) Mod FLAME
 
     End Sub
 

@@ -201,7 +201,6 @@ Module HitCheckModule
                                 oFighter.AddBomb(-1)
                                 oBomb = New BombEffect
                             Else
-                                EMPlay(hSDamage, 1)
                                 oFighter.ShieldGain(-1)
                                 For I = 1 To 2
                                     RateDown()
@@ -273,12 +272,13 @@ Module HitCheckModule
         Dim fRESULT As Integer
         Dim fSW, fSH, fGX, fGY As Double
         fRESULT = 0
-        fGX = Math.Abs(pSX - pEX)
+        fGX = Math.Abs((pSX + pSW / 2) - (pEX + pEW / 2))
         fSW = (pSW / 2) + (pEW / 2)
-        fGY = Math.Abs(pSY - pEY)
+        fGY = Math.Abs((pSY + pSH / 2) - (pEY + pEH / 2))
         fSH = (pSH / 2) + (pEH / 2)
-        ' The test is strict, so boxes that only touch edges do not hit. Example: widths 10 and 20
-        ' at X 0 and 14 give 14 < 15, a hit.
+        ' X and Y are top-left corners, so the centres are compared. The test is strict, so boxes
+        ' that only touch edges do not hit. Example: widths 10 and 20 at X 0 and 9 give centres 5
+        ' and 19, and 14 < 15 is a hit.
         If fGX < fSW And fGY < fSH Then
             fRESULT = 1
         End If

@@ -134,56 +134,56 @@ Module modEasyDxlib 'easydxlibモジュールのみコピー。関数名、定�
         Select Case inKey
 
             Case &H8, &HC8 '左
-                If tKey & &H8 = 0 Then
+                If (tKey And &H8) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H1, &HD0 '下
-                If tKey And &H0 Then
+                If (tKey And &H1) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H2, &HCB '上
-                If tKey And &H0 Then
+                If (tKey And &H2) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H4, &HCD '右
-                If tKey And &H0 Then
+                If (tKey And &H4) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H10, &H2C 'ｚ
-                If tKey And &H0 Then
+                If (tKey And &H10) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H20, &H2D 'x
-                If tKey And &H0 Then
+                If (tKey And &H20) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H2E, &H40 'c
-                If tKey And &H0 Then
+                If (tKey And &H40) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE
                 End If
 
             Case &H39, &H2000 '半角全角
-                If tKey And &H0 Then
+                If (tKey And &H2000) = 0 Then
                     EStick2 = DFALSE
                 Else
                     EStick2 = DTRUE

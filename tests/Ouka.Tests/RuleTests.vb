@@ -28,8 +28,26 @@ Public Class RuleTests
 
     <Fact>
     Public Sub HitCheckAHitsOnOverlapButNotOnTouchingEdges()
-        Assert.Equal(1, HitCheckA(0, 0, 10, 10, 14, 0, 20, 20))
-        Assert.Equal(0, HitCheckA(0, 0, 10, 10, 15, 0, 20, 20))
+        ' X and Y are top-left corners: a small shot over a large enemy's right edge hits.
+        Assert.Equal(1, HitCheckA(38, 0, 4, 4, 0, 0, 40, 40))
+        Assert.Equal(0, HitCheckA(0, 0, 10, 10, 10, 0, 20, 20))
+    End Sub
+
+    <Fact>
+    Public Sub FpsWaitPacesFramesAtSixtyASecond()
+        Dim vFps As New FPSCtrl
+        Dim vTime = Diagnostics.Stopwatch.StartNew()
+        For i = 0 To 30
+            vFps.FPS_Wait()
+        Next
+        Assert.True(vTime.ElapsedMilliseconds >= 450)
+    End Sub
+
+    <Fact>
+    Public Sub EStick2ReadsNoListedKeyAsHeldWhenNoneIs()
+        For Each vKey In {&H8, &H1, &H2, &H4, &H10, &H20, &H40, &H2000}
+            Assert.Equal(DFALSE, EStick2(4097, vKey))
+        Next
     End Sub
 
     <Fact>
