@@ -89,9 +89,9 @@ Public Class frmConfig
             Else
                 .AutoBomb = 0
             End If
-            .ShotButton = aButtonValue(Me.cboShot.SelectedIndex)
-            .LaserButton = aButtonValue(Me.cboLaser.SelectedIndex)
-            .BombButton = aButtonValue(Me.cboBomb.SelectedIndex)
+            If Me.cboShot.SelectedIndex >= 0 Then .ShotButton = aButtonValue(Me.cboShot.SelectedIndex)
+            If Me.cboLaser.SelectedIndex >= 0 Then .LaserButton = aButtonValue(Me.cboLaser.SelectedIndex)
+            If Me.cboBomb.SelectedIndex >= 0 Then .BombButton = aButtonValue(Me.cboBomb.SelectedIndex)
         End With
     End Sub
     ''' <summary>

@@ -54,6 +54,14 @@ Public Class DialogTests
         stConfig = New Config
         readIni()
         Assert.Equal(vChosen, stConfig)
+
+        ' A stored button that is none of the eight shows no choice, and OK keeps it.
+        stConfig.ShotButton = 48
+        Using f As New frmConfig()
+            f.Show()
+            f.btnOK.PerformClick()
+        End Using
+        Assert.Equal(48, stConfig.ShotButton)
     End Sub
 
     <Fact>
