@@ -22,10 +22,10 @@ Public Class EnemyPoper
             ' Types 0 and 1 form a row at the top, 40 px apart. Types 2 and 3 form a column at a
             ' fixed x.
             Case 0, 1
-                oEnemy(vID) = New Enemy(fEnemy, fX, 0)
+                If vID <> -1 Then oEnemy(vID) = New Enemy(fEnemy, fX, 0)
                 fX += 40
             Case 2, 3
-                oEnemy(vID) = New Enemy(fEnemy, fX, fY)
+                If vID <> -1 Then oEnemy(vID) = New Enemy(fEnemy, fX, fY)
                 fY += 40
         End Select
         vPopCnt += 1

@@ -125,6 +125,10 @@ Module MainModule
         ' Flipping here puts the loading text on screen before the blocking loads below.
         EFlip()
 
+        ' Game over comes back here, so what the last load left is freed first.
+        DxLibDLL.DX.InitGraph()
+        DxLibDLL.DX.InitSoundMem()
+
         'リソース
         hFighter = ELoad("m\Fighter.bmp") '自機
 
@@ -143,7 +147,7 @@ Module MainModule
         hEnemy(0) = ELoad("m\enemy1.bmp") '敵1
         hEnemy(1) = ELoad("m\enemy2.bmp") '敵2
         hEnemy(2) = ELoad("m\enemy3.bmp") '敵3
-        hEnemy(3) = ELoad("m\enemy3.bmp") '敵4
+        hEnemy(3) = ELoad("m\enemy4.bmp") '敵4
         hEnemy(4) = ELoad("m\enemyMB1.bmp") '中ボス１
         hEnemy(5) = ELoad("m\enemyMB2.bmp") '中ボス２ 
         hEnemy(6) = ELoad("m\enemyBoss1.bmp") 'ボス１

@@ -121,6 +121,14 @@ Public Class DX
         Return sGraphs.Count - 1
     End Function
 
+    Public Shared Function InitGraph() As Integer
+        For Each g In sGraphs
+            g.Dispose()
+        Next
+        sGraphs.Clear()
+        Return 0
+    End Function
+
     Public Shared Function GetGraphSize(handle As Integer, ByRef w As Integer, ByRef h As Integer) As Integer
         If Not Valid(handle) Then Return -1
         w = sGraphs(handle).Width
@@ -236,6 +244,11 @@ Public Class DX
     Public Shared Function LoadSoundMem(file As String) As Integer
         sSounds += 1
         Return sSounds
+    End Function
+
+    Public Shared Function InitSoundMem() As Integer
+        sSounds = 0
+        Return 0
     End Function
 
     Public Shared Function PlaySoundMem(handle As Integer, playType As Integer) As Integer

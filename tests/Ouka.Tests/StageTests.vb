@@ -53,6 +53,13 @@ Public Class StageTests
         Frames(1)
         Assert.Equal(1, vBossEntry)
         Assert.Equal(ENEMY_TYPE_BOSS, oEnemy(vBossID).EnemyType)
+
+        ' With every enemy slot taken, a wave's enemies are dropped.
+        For i = 0 To 499
+            oEnemy(i) = New Enemy(ENEMY_FIGHTER, 200, 100)
+        Next
+        oPoper(0) = New EnemyPoper(ENEMY_FIGHTER, 200, 0)
+        Frames(1)
     End Sub
 
     <Fact>
@@ -113,6 +120,12 @@ Public Class StageTests
         Assert.Equal(FADE_OVER, vFadeFlag)
         Frames(255)
         Assert.Equal(FUNC_GAMEOVER, Func)
+        ' Loading again after the game over frees the first load, so the handles repeat.
+        Dim vOver = hOver
+        Dim vDamage = hSDamage
+        ImageLoad()
+        Assert.Equal(vOver, hOver)
+        Assert.Equal(vDamage, hSDamage)
         GameInit()
         Assert.Equal(0L, vScore)
         Assert.Equal(1234L, vHiscore)
