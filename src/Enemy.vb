@@ -345,11 +345,10 @@ Public Class Enemy
                 For i = 0 To 19
                     vBalletID = GetBalletID()						'出し方, 軌道として扇形に拡散する
                     If vBalletID <> -1 Then
-                        ' The angle accumulates instead of stepping evenly, so the offsets from
-                        ' the aimed angle are 0, 0.314, 0.942, 1.884 and so on (0.314 times
-                        ' 0+1+…+i). The angle only advances when a bullet slot was free, so a full
-                        ' pool changes the pattern of the shots that do get out.
-                        a += 0.314 * i
+                        ' The angle steps evenly by 0.314, so the 20 bullets make a full ring
+                        ' like ShootCircle. The angle only advances when a bullet slot was free, so
+                        ' a full pool changes the pattern of the shots that do get out.
+                        a += 0.314
                         vX = AngleToVX2(a, aBalletSpeed(1) + Speed_Plus())
                         vY = AngleToVY2(a, aBalletSpeed(1) + Speed_Plus())
                         oBallet(vBalletID) = New Ballet(1, X + Width / 2, Y + Height / 2, vX, vY, a)
@@ -607,7 +606,7 @@ Public Class Enemy
                 Dim vY As Double = 480
 
                 Wiper(35, Height, vX + 150, vY)
-                Wiper(202, Height, vX - 155, vY)
+                Wiper(202, Height, vX - 150, vY)
                 ShootBaramaki(0, Width / 2, 185)
                 fAttackTime = 60
             Case 96
@@ -616,7 +615,7 @@ Public Class Enemy
         vBossAttackTurn += 1
 
         'メインルーチン更新
-        If vBossAttackTurn > 97 Then vBossAttackTurn = 1
+        If vBossAttackTurn > 96 Then vBossAttackTurn = 1
         End Sub
     Public Sub EnemyAttack_MainBoss_Stage5()
         vBossAttackCnt -= 1

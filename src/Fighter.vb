@@ -177,7 +177,7 @@ Public Class Fighter
             Return fBomb
         End Get
         Set(value)
-            If value > 6 Then value = 5
+            If value > 5 Then value = 5
             fBomb = value
         End Set
     End Property
