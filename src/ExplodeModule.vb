@@ -8,7 +8,7 @@ Module ExplodeModule
         Next i
 
         ' When the player explosion ends, fade mode is set to 2. When the boss explosion ends,
-        ' fade mode is set to 1. Both start the fade at 255.
+        ' fade mode is set to 1 unless the game-over fade has begun. Both start the fade at 255.
         If oSelfExplode IsNot Nothing Then
             oSelfExplode.DrawExplode()
             If oSelfExplode.beErase = 1 Then
@@ -21,7 +21,7 @@ Module ExplodeModule
             oBossExplode.Bomb()
             If oBossExplode.beErase = 1 Then
                 oBossExplode = Nothing
-                vFadeFlag = 1 : vFadeOut = 255
+                If vFadeFlag = 0 Then vFadeFlag = 1 : vFadeOut = 255
             End If
         End If
 

@@ -111,6 +111,8 @@ Public Class StageTests
         Frames(60)
         vScore = 1234
         vHiscore = 1234
+        ' A boss explosion still under way doesn't turn the lost game into a stage clear.
+        oBossExplode = New BossExplode(300, 100)
         BulletOnFighter()
         Frames(1)
         Assert.Null(oFighter)
