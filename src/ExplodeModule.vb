@@ -13,7 +13,7 @@ Module ExplodeModule
             oSelfExplode.DrawExplode()
             If oSelfExplode.beErase = 1 Then
                 oSelfExplode = Nothing
-                vFadeFlag = 2 : vFadeOut = 255
+                vFadeFlag = FADE_OVER : vFadeOut = 255
             End If
         End If
 
@@ -21,7 +21,7 @@ Module ExplodeModule
             oBossExplode.Bomb()
             If oBossExplode.beErase = 1 Then
                 oBossExplode = Nothing
-                If vFadeFlag = 0 Then vFadeFlag = 1 : vFadeOut = 255
+                If vFadeFlag = 0 Then vFadeFlag = FADE_CLEAR : vFadeOut = 255
             End If
         End If
 

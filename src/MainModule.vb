@@ -13,7 +13,7 @@ Module MainModule
         DxInit()
 
         'ゲームのオープニング
-        Func = 0 'オープニング
+        Func = FUNC_INIT 'オープニング
 
         '主ループ
         Do
@@ -29,7 +29,7 @@ Module MainModule
 
                 ' Game over sets Func back to 0, so loading and GameInit run again after every
                 ' game over. That resets score, stage and multiplier.
-                Case 0
+                Case FUNC_INIT
                     '画像やサウンドをロード
                     ImageLoad()
 
@@ -37,45 +37,45 @@ Module MainModule
                     GameInit()
 
                     'タイトル表示
-                    Func = 100
+                    Func = FUNC_TITLE
 
-                Case 100
+                Case FUNC_TITLE
                     'タイトル
                     Title()
 
                     'ステージの初期化
-                    Func = 150
+                    Func = FUNC_STAGEINIT
 
-                Case 150
+                Case FUNC_STAGEINIT
                     'ステージの初期化
                     StageInit()
 
                     'メイン処理
-                    Func = 200
+                    Func = FUNC_MAIN
 
-                Case 200
+                Case FUNC_MAIN
                     'メイン
                     GameMain()
 
-                Case 250
+                Case FUNC_CLEAR
                     'ステージクリア
                     StageClear()
 
-                Case 270
+                Case FUNC_ALLCLEAR
                     '全クリア
                     AllClear()
                     ' AllClear has already set vStage to 1 and vLoop to 2. GameInit is skipped
                     ' here, so the score carries into the second loop.
-                    Func = 150
+                    Func = FUNC_STAGEINIT
 
-                Case 300
+                Case FUNC_GAMEOVER
                     'ゲームオーバー
                     GameOver()
 
                     'メンテナンスのためタイトルに
-                    Func = 0
+                    Func = FUNC_INIT
 
-                Case 400
+                Case FUNC_QUIT
                     Exit Do
             End Select
 
@@ -315,15 +315,15 @@ Module MainModule
 
             If vFadeOut <= 0 Then
                 Select Case vFadeFlag
-                    Case 1
+                    Case FADE_CLEAR
                         'ステージクリア
-                        Func = 250
+                        Func = FUNC_CLEAR
                         ' Exit Sub skips all drawing and updating for the frame in which the
                         ' screen changes.
                         Exit Sub
-                    Case 2
+                    Case FADE_OVER
                         'ゲームオーバー
-                        Func = 300
+                        Func = FUNC_GAMEOVER
                         Exit Sub
                 End Select
             End If
@@ -507,9 +507,9 @@ Module MainModule
         vStage += 1
         vBossEntry = 0
         If vStage > 5 Then
-            Func = 270
+            Func = FUNC_ALLCLEAR
         Else
-            Func = 150
+            Func = FUNC_STAGEINIT
         End If
         ' Difficulty rises by 2 per cleared stage, up to 30.
         vDiffRapid += 2
