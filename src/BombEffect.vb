@@ -22,7 +22,7 @@ Public Class BombEffect
         For i = 0 To 499
             If oEnemy(i) IsNot Nothing Then
                 oEnemy(i).Damage()
-                If oEnemy(i).Break = 1 And oEnemy(i).EnemyType <> 2 Then EnemyBreak(i)
+                If oEnemy(i).Break = 1 And oEnemy(i).EnemyType <> ENEMY_TYPE_BOSS Then EnemyBreak(i)
             End If
         Next i
 

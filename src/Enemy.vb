@@ -35,7 +35,7 @@ Public Class Enemy
         ' Types above 5 are bosses, 4 and 5 are mid-bosses and 0 to 3 are small craft. The
         ' EnemyType property repeats these same bounds.
         If fEnemyType > 5 Then			'HPの設定
-            fHP = 1500
+            fHP = BOSS_MAXHP
         ElseIf fEnemyType > 3 Then
             fHP = 50
         Else
@@ -94,17 +94,17 @@ Public Class Enemy
             End Select
         Else						'雑魚の時、敵の動き
             Select Case fEnemyType
-                Case 0
+                Case ENEMY_FIGHTER
                     EnemyMove_Fighter()
-                Case 1
+                Case ENEMY_HELI
                     EnemyMove_Heli()
-                Case 2
+                Case ENEMY_TANK
                     EnemyMove_Tank()
-                Case 3
+                Case ENEMY_TANK_STAY
                     EnemyMove_Tank_Stay()
-                Case 4
+                Case ENEMY_MIDBOSS_TANK
                     EnemyMove_TankMidBoss()
-                Case 5
+                Case ENEMY_MIDBOSS_AIR
                     EnemyMove_AirMidBoss()
             End Select
         End If
@@ -289,7 +289,7 @@ Public Class Enemy
         If fEnemyType > 5 Then						'ボスキャラ
             EnemyAttack_MainBoss_Main()
         ElseIf fEnemyType >= 4 Then				'中ボス
-            If fEnemyType = 4 Then			'弾の種類に応じての処理
+            If fEnemyType = ENEMY_MIDBOSS_TANK Then			'弾の種類に応じての処理
                 EnemyAttack_MidBoss_Tank()
             Else
                 EnemyAttack_Midboss_Air()
@@ -317,7 +317,7 @@ Public Class Enemy
             vY = AngleToVY2(a, aBalletSpeed(0) + Speed_Plus())
             ' GetBalletID returns -1 when no slot is free, and the shot is then dropped without
             ' retry.
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, X + Width / 2, Y + Height / 2, vX, vY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, X + Width / 2, Y + Height / 2, vX, vY, a)
         End If
     End Sub
     Public Sub EnemyAttack_MidBoss_Tank()
@@ -351,7 +351,7 @@ Public Class Enemy
                         a += 0.314
                         vX = AngleToVX2(a, aBalletSpeed(1) + Speed_Plus())
                         vY = AngleToVY2(a, aBalletSpeed(1) + Speed_Plus())
-                        oBallet(vBalletID) = New Ballet(1, X + Width / 2, Y + Height / 2, vX, vY, a)
+                        oBallet(vBalletID) = New Ballet(BALLET_SPEED, X + Width / 2, Y + Height / 2, vX, vY, a)
                     End If
                 Next
             End If
@@ -383,7 +383,7 @@ Public Class Enemy
                 vX = AngleToVX2(a, aBalletSpeed(0) + Speed_Plus())
                 vY = AngleToVY2(a, aBalletSpeed(0) + Speed_Plus())
                 vBalletID = GetBalletID()						'出し方, 軌道として扇形に拡散する
-                If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, X + Width / 2, Y + Height / 2, vX, vY, a)
+                If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, X + Width / 2, Y + Height / 2, vX, vY, a)
             End If
         End If
     End Sub
@@ -679,7 +679,7 @@ Public Class Enemy
             vVX = AngleToVX2(a, 2 + Speed_Plus())
             vVY = AngleToVY2(a, 2 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next
 
         For i = 0 To 19		'バック
@@ -689,7 +689,7 @@ Public Class Enemy
             vVX = AngleToVX2(a, 2 + Speed_Plus())
             vVY = AngleToVY2(a, 2 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next
     End Sub		'目を描く
 
@@ -706,7 +706,7 @@ Public Class Enemy
         ' before trying.
         If vBalletID <> -1 Then
             EMPlay(hSGun, 1)
-            oBallet(vBalletID) = New Ballet(1, vX, vY, vVX, vVY, a)
+            oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         End If
     End Sub
 
@@ -721,7 +721,7 @@ Public Class Enemy
         vBalletID = GetBalletID()
         If vBalletID <> -1 Then
             EMPlay(hSGun, 1)
-            oBallet(vBalletID) = New Ballet(1, vX, vY, vVX, vVY, a)
+            oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         End If
     End Sub
     Public Sub ShootCircle(pX As Double, pY As Double)
@@ -741,7 +741,7 @@ Public Class Enemy
             vVX = AngleToVX2(a, 2 + Speed_Plus())
             vVY = AngleToVY2(a, 2 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next i
     End Sub
     Public Sub ShootBaramaki(pMode As Integer, pX As Double, pY As Double)
@@ -759,13 +759,13 @@ Public Class Enemy
             vVX = AngleToVX2(a, 2 + Speed_Plus())
             vVY = AngleToVY2(a, 2 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         ElseIf pMode = 1 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
             vVX = AngleToVX2(a, 2 + Speed_Plus())
             vVY = AngleToVY2(a, 2 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(0, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         End If
     End Sub
     Public Sub ShootBaramakiHigh(pMode As Integer, pX As Double, pY As Double)
@@ -783,13 +783,13 @@ Public Class Enemy
             vVX = AngleToVX2(a, 4 + Speed_Plus())
             vVY = AngleToVY2(a, 4 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(1, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         ElseIf pMode = 1 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
             vVX = AngleToVX2(a, 4 + Speed_Plus())
             vVY = AngleToVY2(a, 4 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(1, vX, vY, vVX, vVY, a)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         End If
     End Sub
     Public Sub ShootLaser(pX As Double, pY As Double)
@@ -799,7 +799,7 @@ Public Class Enemy
         If vBalletID <> -1 Then
             EMPlay(hSLaserE, 1)
             ' Lasers fly straight down at 8 + Speed_Plus with angle PI / 2.
-            oBallet(vBalletID) = New Ballet(2, vX, vY, 0, 8 + Speed_Plus(), PI / 2)
+            oBallet(vBalletID) = New Ballet(BALLET_LASER, vX, vY, 0, 8 + Speed_Plus(), PI / 2)
         End If
     End Sub
     Public Sub Shot5WayHigh(pX As Double, pY As Double)
@@ -831,7 +831,7 @@ Public Class Enemy
             vVX = AngleToVX2(VectorAngle, 4 + Speed_Plus())
             vVY = AngleToVY2(VectorAngle, 4 + Speed_Plus())
             vBalletID = GetBalletID()
-            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(1, FromX, FromY, vVX, vVY, VectorAngle)
+            If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, FromX, FromY, vVX, vVY, VectorAngle)
         Next
     End Sub
 
@@ -851,11 +851,11 @@ Public Class Enemy
     Public ReadOnly Property EnemyType As Object
         Get
             If fEnemyType > 5 Then			'ボスキャラ
-                EnemyType = 2
+                EnemyType = ENEMY_TYPE_BOSS
             ElseIf fEnemyType > 3 Then		'中ボス
-                EnemyType = 1
+                EnemyType = ENEMY_TYPE_MIDBOSS
             Else							'ザコ
-                EnemyType = 0
+                EnemyType = ENEMY_TYPE_ZAKO
             End If
         End Get
     End Property
@@ -866,18 +866,18 @@ Public Class Enemy
         Get
             Select Case fEnemyType
                 Case 0, 1, 5
-                    Area = 0
+                    Area = AREA_AIR
                 Case 2, 3, 4
-                    Area = 1
-                Case 6
+                    Area = AREA_GROUND
+                Case ENEMY_MAINBOSS
                     If vStage = 2 Then
                         'The stage2's straghtstone
-                        Area = 1
+                        Area = AREA_GROUND
                     Else
-                        Area = 0
+                        Area = AREA_AIR
                     End If
                 Case Else
-                    Area = 0
+                    Area = AREA_AIR
             End Select
         End Get
     End Property

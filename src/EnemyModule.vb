@@ -73,13 +73,13 @@ Module EnemyModule
         ' The boss arrives at 7200, after the wave window closes at 6600.
         If vTimeCnt = 7200 Then
             EMStop(hSBGM(vStage))
-            If vStage < 5 Then EMPlay(hSBossBGM, 3) Else EMPlay(hSLastBossBGM, 3)
+            If vStage < 5 Then EMPlay(hSBossBGM, DX.DX_PLAYTYPE_LOOP) Else EMPlay(hSLastBossBGM, DX.DX_PLAYTYPE_LOOP)
             vId = GetEnemyID()
             If vId <> -1 Then
                 ' Centres the boss on x 320. For example, a width of 128 gives x 256.
                 vX = 320 - aBossWidth(vStage) / 2
                 vY = 0
-                oEnemy(vId) = New Enemy(6, vX, vY)
+                oEnemy(vId) = New Enemy(ENEMY_MAINBOSS, vX, vY)
                 vBossEntry = 1
                 vBossID = vId
             End If
@@ -98,7 +98,7 @@ Module EnemyModule
     Public Sub EnemyEntry_Test()
         If vTimeCnt = 100 Then
             Dim vID As Integer = GetEnemyID()
-            If vID <> -1 Then oEnemy(vID) = New Enemy(6, 200, 30)
+            If vID <> -1 Then oEnemy(vID) = New Enemy(ENEMY_MAINBOSS, 200, 30)
         End If
     End Sub
     Public Sub EnemyMove()

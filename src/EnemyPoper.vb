@@ -21,10 +21,10 @@ Public Class EnemyPoper
         Select Case fEnemy
             ' Types 0 and 1 form a row at the top, 40 px apart. Types 2 and 3 form a column at a
             ' fixed x.
-            Case 0, 1
+            Case ENEMY_FIGHTER, ENEMY_HELI
                 If vID <> -1 Then oEnemy(vID) = New Enemy(fEnemy, fX, 0)
                 fX += 40
-            Case 2, 3
+            Case ENEMY_TANK, ENEMY_TANK_STAY
                 If vID <> -1 Then oEnemy(vID) = New Enemy(fEnemy, fX, fY)
                 fY += 40
         End Select

@@ -59,14 +59,14 @@ Public Class Fighter
         ' every 7 frames.
         If (vKey And stConfig.ShotButton) <> 0 And fInvisible <= 0 AndAlso vShotCnt Mod 10 = 0 Then
             vShotCnt = 0
-            Fire(0)
+            Fire(SHOT_NORMAL)
         End If
 
         If (vKey And stConfig.LaserButton) <> 0 And fInvisible <= 0 Then
             fSlow = 1
             If vShotCnt Mod 7 = 0 And fLaser > 0 Then
                 vShotCnt = 0
-                Fire(1)
+                Fire(SHOT_LASER)
                 ' Each laser volley costs 20 of the 1000 energy, which allows 50 volleys.
                 ' Releasing the button refills energy to full at once.
                 LaserGain(-20)
@@ -109,10 +109,10 @@ Public Class Fighter
         Dim vSX As Double = X + Width / 2 - 9
         Dim vMax As Integer
 
-        If pShotType = 0 Then
+        If pShotType = SHOT_NORMAL Then
             EMPlay(hSShot, 1)
             vMax = 6
-        ElseIf pShotType = 1 Then
+        ElseIf pShotType = SHOT_LASER Then
             EMPlay(hSLaser, 1)
             vMax = 4
         End If

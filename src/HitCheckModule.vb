@@ -27,13 +27,13 @@ Module HitCheckModule
                         End With
                         If CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH)) = 1 Then
                             'ヒットしていた
-                            If oShot(I).ShotType = 0 Then
+                            If oShot(I).ShotType = SHOT_NORMAL Then
                                 oEnemy(J).Damage(1)
-                            ElseIf oShot(I).ShotType = 1 Then
+                            ElseIf oShot(I).ShotType = SHOT_LASER Then
                                 oEnemy(J).Damage(1)
                             End If
                             'ショットを消す
-                            If (oShot(I).ShotType = 0) Or (oEnemy(J).EnemyType >= 1) Then
+                            If (oShot(I).ShotType = SHOT_NORMAL) Or (oEnemy(J).EnemyType >= ENEMY_TYPE_MIDBOSS) Then
                                 oShot(I) = Nothing
                             End If
                             ' The enemy is removed only once it reports Break = 1. Until then,
@@ -60,7 +60,7 @@ Module HitCheckModule
         Dim fHit As Integer
         Dim fExID As Integer
         Select Case oEnemy(J).EnemyType
-            Case 0
+            Case ENEMY_TYPE_ZAKO
                 '雑魚を消滅
                 vEnemyHitDown += 1
                 '得点
@@ -74,9 +74,9 @@ Module HitCheckModule
                 If fExID <> -1 Then
                     oExplode(fExID) = New Explode(oEnemy(J).X, oEnemy(J).Y)
                 End If
-            Case 1, 2
+            Case ENEMY_TYPE_MIDBOSS, ENEMY_TYPE_BOSS
                 fHit = oEnemy(J).EnemyType
-                If oEnemy(J).EnemyType = 1 Then
+                If oEnemy(J).EnemyType = ENEMY_TYPE_MIDBOSS Then
                     '敵を消滅
                     vEnemyHitDown += 1
                     '得点
@@ -114,7 +114,7 @@ Module HitCheckModule
             If oFighter IsNot Nothing And oFighter.Invisible = 0 Then
                 For I = 0 To 499
                     If oEnemy(I) IsNot Nothing Then
-                        If oEnemy(I).Area = 0 Then
+                        If oEnemy(I).Area = AREA_AIR Then
                             With oEnemy(I)
                                 fSX = .X
                                 fSY = .Y
@@ -142,7 +142,7 @@ Module HitCheckModule
                                     Next
                                     ' Only type 0 enemies vanish on contact. Larger ones stay and
                                     ' can hit again on later frames.
-                                    If oEnemy(I).EnemyType = 0 Then
+                                    If oEnemy(I).EnemyType = ENEMY_TYPE_ZAKO Then
                                         oEnemy(I) = Nothing
                                     End If
                                     If oFighter.Over = 1 Then
@@ -176,7 +176,7 @@ Module HitCheckModule
                     If oBallet(J) IsNot Nothing Then
                         ' Type 2 uses the box test, and types 0 and 1 use the swept circle test.
                         Select Case oBallet(J).BalletType
-                            Case 2
+                            Case BALLET_LASER
                                 With oBallet(J)
                                     fSX = .X
                                     fSY = .Y
@@ -190,7 +190,7 @@ Module HitCheckModule
                                     fEH = .Height
                                 End With
                                 fHit = CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH))
-                            Case 0, 1
+                            Case BALLET_NORMAL, BALLET_SPEED
                                 fHit = HitCheckB(CInt(oBallet(J).BalletType), J)
                         End Select
                         If fHit = 1 Then
@@ -253,9 +253,9 @@ Module HitCheckModule
                             ' Type 1 adds a bomb and type 0 adds shield. Other types are picked up
                             ' with no effect.
                             Select Case oItem(J).ItemType
-                                Case 1
+                                Case ITEM_BOMB
                                     oFighter.AddBomb(1)
-                                Case 0
+                                Case ITEM_SHIELD
                                     oFighter.ShieldGain(1)
                             End Select
                             oItem(J) = Nothing

@@ -5,10 +5,10 @@ Module ItemModule
         If vTimeCnt > 6600 Then Exit Sub
         ' Exact frame matches give type 1 at 2300 and 4600 and type 0 at 3300, one drop each.
         If vTimeCnt = 2300 Or vTimeCnt = 4600 Then
-            ItemDrop(1)
+            ItemDrop(ITEM_BOMB)
         End If
         If vTimeCnt = 3300 Then
-            ItemDrop(0)
+            ItemDrop(ITEM_SHIELD)
         End If
         ItemMove()
         ItemDraw()

@@ -31,7 +31,7 @@ Public Class Shooter
     Public Sub AttackMain()
         ' Only pattern 0 fires. For any other fAIMType nothing is fired and ShotEnd stays 0.
         Select Case fAIMType
-            Case 0
+            Case AIM_PLAYER
                 AttackMain_01()
                 fShotEnd = 1
         End Select
@@ -49,7 +49,7 @@ Public Class Shooter
         ' When GetBalletID returns -1, no bullet is created on this call.
         tNo = GetBalletID()
         If tNo <> -1 Then
-            oBallet(tNo) = New Ballet(0, fX, fY, tVX, tVY, fAngle)
+            oBallet(tNo) = New Ballet(BALLET_NORMAL, fX, fY, tVX, tVY, fAngle)
         End If
     End Sub
 
