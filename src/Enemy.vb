@@ -122,7 +122,7 @@ Public Class Enemy
         '----------------------------------------------------------
         If vCnt = 0 Then				'カウンタ値に応じた動き
             fVX = 0
-            fVY = 4
+            fVY = AIRZAKO_SPEED
         End If
         If vCnt = fMoveTime Then
             fVX = 0
@@ -131,11 +131,11 @@ Public Class Enemy
         If vCnt = fMoveTime + fWaitTime Then
             ' GetRand(1) gives 0 or 1, so each direction has an even chance.
             If DX.GetRand(1) = 0 Then
-                fVX = -4
+                fVX = -AIRZAKO_SPEED
             Else
-                fVX = 4
+                fVX = AIRZAKO_SPEED
             End If
-            fVY = 4
+            fVY = AIRZAKO_SPEED
         End If
     End Sub
     Public Sub EnemyMove_Heli()
@@ -146,7 +146,7 @@ Public Class Enemy
         '----------------------------------------------------------
         If vCnt = 0 Then				'カウンタ値に応じた動き
             fVX = 0
-            fVY = 4
+            fVY = AIRZAKO_SPEED
         End If
         If vCnt = fMoveTime Then
             fVX = 0
@@ -156,13 +156,13 @@ Public Class Enemy
             ' GetRand(2) gives 0, 1 or 2, so the helicopter leaves left, straight or right.
             Select Case DX.GetRand(2)
                 Case 0
-                    fVX = -4
+                    fVX = -AIRZAKO_SPEED
                 Case 1
                     fVX = 0
                 Case 2
-                    fVX = 4
+                    fVX = AIRZAKO_SPEED
             End Select
-            fVY = -4
+            fVY = -AIRZAKO_SPEED
         End If
     End Sub
     Public Sub EnemyMove_Tank()
@@ -174,9 +174,9 @@ Public Class Enemy
         If vCnt = 0 Then				'カウンタ値に応じた動き
             ' Tanks starting at X 320 or more drive left and the rest drive right.
             If X >= 320.0 Then
-                fVX = -2
+                fVX = -TANKZAKO_SPEED
             Else
-                fVX = 2
+                fVX = TANKZAKO_SPEED
             End If
             fVY = 1
         End If
@@ -190,9 +190,9 @@ Public Class Enemy
         '敵の動き
         If vCnt = 0 Then				'カウンタ値に応じた動き
             If X >= 320.0 Then
-                fVX = -2
+                fVX = -TANKZAKO_SPEED
             Else
-                fVX = 2
+                fVX = TANKZAKO_SPEED
             End If
             fVY = 1
         End If
@@ -676,8 +676,8 @@ Public Class Enemy
             vX = X + Width / 2 + Math.Cos(1.57 + 12 / 180 * PI * vCnt) * 100
             vY = Y + Height / 2 + Math.Sin(1.57 + 12 / 180 * PI * vCnt) * 100
             a = 0.314 * i
-            vVX = AngleToVX2(a, 2 + Speed_Plus())
-            vVY = AngleToVY2(a, 2 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next
@@ -686,8 +686,8 @@ Public Class Enemy
             vX = X + Width / 2 + Math.Cos(1.57 - 12 / 180 * PI * vCnt) * 100
             vY = Y + Height / 2 + Math.Sin(1.57 - 12 / 180 * PI * vCnt) * 100
             a = 0.314 * i
-            vVX = AngleToVX2(a, 2 + Speed_Plus())
-            vVY = AngleToVY2(a, 2 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next
@@ -700,8 +700,8 @@ Public Class Enemy
         Dim vX As Double = X + pX - 16 / 2
         Dim vY As Double = Y + pY
         Dim a As Double = ShotAtan2(vX, vY)
-        Dim vVX As Double = AngleToVX2(a, 4 + Speed_Plus())
-        Dim vVY As Double = AngleToVY2(a, 4 + Speed_Plus())
+        Dim vVX As Double = AngleToVX2(a, BALLETSPEED_HIGH + Speed_Plus())
+        Dim vVY As Double = AngleToVY2(a, BALLETSPEED_HIGH + Speed_Plus())
         ' The sound plays only when a slot is free. ShootCircle and the spread shots play theirs
         ' before trying.
         If vBalletID <> -1 Then
@@ -716,8 +716,8 @@ Public Class Enemy
         Dim vX As Double = X + pX - 16 / 2
         Dim vY As Double = Y + pY
         Dim a As Double = Math.Atan2(pTY - vY, pTX - vX)
-        Dim vVX As Double = AngleToVX2(a, 4 + Speed_Plus())
-        Dim vVY As Double = AngleToVY2(a, 4 + Speed_Plus())
+        Dim vVX As Double = AngleToVX2(a, BALLETSPEED_HIGH + Speed_Plus())
+        Dim vVY As Double = AngleToVY2(a, BALLETSPEED_HIGH + Speed_Plus())
         vBalletID = GetBalletID()
         If vBalletID <> -1 Then
             EMPlay(hSGun, 1)
@@ -738,8 +738,8 @@ Public Class Enemy
         EMPlay(hSShotGun, 1)
         For i = 0 To 19
             a = tmp + 0.314 * i
-            vVX = AngleToVX2(a, 2 + Speed_Plus())
-            vVY = AngleToVY2(a, 2 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         Next i
@@ -756,14 +756,14 @@ Public Class Enemy
         'realtime
         If pMode = 0 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
-            vVX = AngleToVX2(a, 2 + Speed_Plus())
-            vVY = AngleToVY2(a, 2 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         ElseIf pMode = 1 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
-            vVX = AngleToVX2(a, 2 + Speed_Plus())
-            vVY = AngleToVY2(a, 2 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_NORMAL, vX, vY, vVX, vVY, a)
         End If
@@ -780,14 +780,14 @@ Public Class Enemy
         'realtime
         If pMode = 0 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
-            vVX = AngleToVX2(a, 4 + Speed_Plus())
-            vVY = AngleToVY2(a, 4 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_HIGH + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_HIGH + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         ElseIf pMode = 1 Then
             a = ShotAtan2(vX, vY) + GetRang(PI / 4)
-            vVX = AngleToVX2(a, 4 + Speed_Plus())
-            vVY = AngleToVY2(a, 4 + Speed_Plus())
+            vVX = AngleToVX2(a, BALLETSPEED_HIGH + Speed_Plus())
+            vVY = AngleToVY2(a, BALLETSPEED_HIGH + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, vX, vY, vVX, vVY, a)
         End If
@@ -799,7 +799,7 @@ Public Class Enemy
         If vBalletID <> -1 Then
             EMPlay(hSLaserE, 1)
             ' Lasers fly straight down at 8 + Speed_Plus with angle PI / 2.
-            oBallet(vBalletID) = New Ballet(BALLET_LASER, vX, vY, 0, 8 + Speed_Plus(), PI / 2)
+            oBallet(vBalletID) = New Ballet(BALLET_LASER, vX, vY, 0, BALLETSPEED_LASER + Speed_Plus(), PI / 2)
         End If
     End Sub
     Public Sub Shot5WayHigh(pX As Double, pY As Double)
@@ -828,8 +828,8 @@ Public Class Enemy
             ' With this aperture, the steps -4 to 4 give offsets of about -0.598, -0.299, 0, 0.299
             ' and 0.598 rad around the aimed angle.
             VectorAngle = TargetAngle + (SwingSteps(i) * Aperture)
-            vVX = AngleToVX2(VectorAngle, 4 + Speed_Plus())
-            vVY = AngleToVY2(VectorAngle, 4 + Speed_Plus())
+            vVX = AngleToVX2(VectorAngle, BALLETSPEED_HIGH + Speed_Plus())
+            vVY = AngleToVY2(VectorAngle, BALLETSPEED_HIGH + Speed_Plus())
             vBalletID = GetBalletID()
             If vBalletID <> -1 Then oBallet(vBalletID) = New Ballet(BALLET_SPEED, FromX, FromY, vVX, vVY, VectorAngle)
         Next

@@ -110,7 +110,7 @@ Module EnemyModule
                 If oEnemy(i).Out = 1 AndAlso oEnemy(i).Revise = 0 Then
                     oEnemy(i) = Nothing
                     vLostCnt += 1
-                    If vLostCnt = 3 Then RateDown() : vLostCnt = 0
+                    If vLostCnt = RATE_DOWN Then RateDown() : vLostCnt = 0
                 End If
             End If
         Next i

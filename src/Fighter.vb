@@ -57,14 +57,14 @@ Public Class Fighter
 
         ' vShotCnt is shared and reset on each volley, so shots fire every 10 frames and lasers
         ' every 7 frames.
-        If (vKey And stConfig.ShotButton) <> 0 And fInvisible <= 0 AndAlso vShotCnt Mod 10 = 0 Then
+        If (vKey And stConfig.ShotButton) <> 0 And fInvisible <= 0 AndAlso vShotCnt Mod RAPID_NORMAL = 0 Then
             vShotCnt = 0
             Fire(SHOT_NORMAL)
         End If
 
         If (vKey And stConfig.LaserButton) <> 0 And fInvisible <= 0 Then
             fSlow = 1
-            If vShotCnt Mod 7 = 0 And fLaser > 0 Then
+            If vShotCnt Mod RAPID_LASER = 0 And fLaser > 0 Then
                 vShotCnt = 0
                 Fire(SHOT_LASER)
                 ' Each laser volley costs 20 of the 1000 energy, which allows 50 volleys.
@@ -91,10 +91,10 @@ Public Class Fighter
 
         ' Bits are 8 up, 1 down, 2 left and 4 right. A later check overrides an earlier one, so
         ' down beats up and right beats left. Slow mode halves the step from 4 to 2.
-        If (vKey And 8) <> 0 Then vMY = -4 / vDiv
-        If (vKey And 1) <> 0 Then vMY = 4 / vDiv
-        If (vKey And 2) <> 0 Then vMX = -4 / vDiv
-        If (vKey And 4) <> 0 Then vMX = 4 / vDiv
+        If (vKey And 8) <> 0 Then vMY = -FIGHTER_SPEED / vDiv
+        If (vKey And 1) <> 0 Then vMY = FIGHTER_SPEED / vDiv
+        If (vKey And 2) <> 0 Then vMX = -FIGHTER_SPEED / vDiv
+        If (vKey And 4) <> 0 Then vMX = FIGHTER_SPEED / vDiv
 
         Move(vMX, vMY)
 

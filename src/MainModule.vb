@@ -203,12 +203,12 @@ Module MainModule
     End Sub
 
     Public Sub GameInit()
-        aShotSpeed(0) = 4
-        aShotSpeed(1) = 8
+        aShotSpeed(0) = SHOT_SPEED
+        aShotSpeed(1) = LASER_SPEED
 
-        aBalletSpeed(0) = 2
-        aBalletSpeed(1) = 4
-        aBalletSpeed(2) = 8
+        aBalletSpeed(0) = BALLETSPEED_SLOW
+        aBalletSpeed(1) = BALLETSPEED_HIGH
+        aBalletSpeed(2) = BALLETSPEED_LASER
 
 
         oFighter = Nothing
@@ -594,7 +594,7 @@ Module MainModule
         End If
         ' Every 20th call doubles the rate, whatever pRate is.
         vScoreCnt += 1
-        If vScoreCnt = 20 Then
+        If vScoreCnt = RATE_UP Then
             RateUp()
             vScoreCnt = 0
         End If
