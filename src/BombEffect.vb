@@ -28,7 +28,7 @@ Public Class BombEffect
 
         '爆風
         For i = 0 To 9
-            EDraw(SCREEN_X + Rand(SCREEN_W - 36), SCREEN_Y + Rand(SCREEN_H - 36), hExplode(vLevel Mod 3), 1)
+            EDraw(SCREEN_X + Rand(SCREEN_W - 36), SCREEN_Y + Rand(SCREEN_H - 36), hExplode(vLevel Mod 3), DTRUE)
         Next i
         vLevel += 1
         If vLevel >= 60 Then fErase = 1

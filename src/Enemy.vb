@@ -817,7 +817,7 @@ Public Class Enemy
         Dim i As Integer
 
         'Fromの為のtargetangle
-        Dim Aperture As Double = 0.14952380952380953
+        Dim Aperture As Double = PI / 21
         TargetAngle = ShotAtan2(vX, vY)
 
         EMPlay(hSShotGun, 1)

@@ -25,7 +25,7 @@ Public Class Explode
             vNo = 2
         End If
 
-        EDraw(X, Y, hExplode(vNo), 1)
+        EDraw(X, Y, hExplode(vNo), DTRUE)
         vLevel += 1
         If vLevel > 10 Then fErase = 1
     End Sub

@@ -1,6 +1,6 @@
 Module HitCheckModule
     Private Const PI As Double = 3.14
-    Private Const PI2 = 3.14 * 2
+    Private Const PI2 = PI * 2
     '---------------------------------
     '       ショットと当たり判定
     '---------------------------------

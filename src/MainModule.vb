@@ -81,7 +81,7 @@ Module MainModule
 
             'フレームレートの待機
             Do
-            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 16.666666666666668 ' 1000 / 60
+            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 1000 / 60
             ' GetNowCount counts whole milliseconds, so the wait above really ends at 17 ms. That
             ' gives about 58.8 frames per second at most, and slow frames are not made up.
             DxLibDLL.DX.ScreenFlip()
@@ -409,7 +409,7 @@ Module MainModule
 
             'フレームレートの待機
             Do
-            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 16.666666666666668 ' 1000 / 60
+            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 1000 / 60
 
             If CheckQuit() = 1 Then
                 EEnd()
@@ -493,7 +493,7 @@ Module MainModule
 
             'フレームレートの待機
             Do
-            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 16.666666666666668 ' 1000 / 60
+            Loop Until DxLibDLL.DX.GetNowCount - vFpsWait >= 1000 / 60
 
             tStick = EStick1(4097)
             If ((tStick And stConfig.ShotButton) <> 0 Or (tStick And stConfig.LaserButton) <> 0 Or (tStick And stConfig.BombButton) <> 0) Or (tStick And &H2000) Then
