@@ -694,7 +694,6 @@ Public Class Enemy
     End Sub		'目を描く
 
     Public Sub ShootHiSppedBallet(pX As Double, pY As Double)
-        Dim AirGunPosX As Double() = {10.0#, 160.0#}		'銃口の横位相
         Dim vBalletID As Integer = GetBalletID()			'ショット
         ' Every muzzle position is shifted 8 pixels left of pX.
         Dim vX As Double = X + pX - 16 / 2

@@ -25,7 +25,7 @@ Module HitCheckModule
                             fEW = .Width
                             fEH = .Height
                         End With
-                        If CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH)) = 1 Then
+                        If HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH) = 1 Then
                             'ヒットしていた
                             If oShot(I).ShotType = SHOT_NORMAL Then
                                 oEnemy(J).Damage(1)
@@ -57,7 +57,6 @@ Module HitCheckModule
     '       壊れた敵の消滅
     '---------------------------------
     Sub EnemyBreak(ByVal J As Integer)
-        Dim fHit As Integer
         Dim fExID As Integer
         Select Case oEnemy(J).EnemyType
             Case ENEMY_TYPE_ZAKO
@@ -75,7 +74,6 @@ Module HitCheckModule
                     oExplode(fExID) = New Explode(oEnemy(J).X, oEnemy(J).Y)
                 End If
             Case ENEMY_TYPE_MIDBOSS, ENEMY_TYPE_BOSS
-                fHit = oEnemy(J).EnemyType
                 If oEnemy(J).EnemyType = ENEMY_TYPE_MIDBOSS Then
                     '敵を消滅
                     vEnemyHitDown += 1
@@ -127,7 +125,7 @@ Module HitCheckModule
                                 fEW = .Width
                                 fEH = .Height
                             End With
-                            fHit = CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH))
+                            fHit = HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH)
                             If fHit = 1 Then
                                 '自機にヒット
                                 If stConfig.AutoBomb = 1 And oFighter.Bomb > 0 Then
@@ -189,9 +187,9 @@ Module HitCheckModule
                                     fEW = .Width
                                     fEH = .Height
                                 End With
-                                fHit = CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH))
+                                fHit = HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH)
                             Case BALLET_NORMAL, BALLET_SPEED
-                                fHit = HitCheckB(CInt(oBallet(J).BalletType), J)
+                                fHit = HitCheckB(oBallet(J).BalletType, J)
                         End Select
                         If fHit = 1 Then
                             '自機にヒット
@@ -246,7 +244,7 @@ Module HitCheckModule
                             fEW = .Width
                             fEH = .Height
                         End With
-                        fHit = CInt(HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH))
+                        fHit = HitCheckA(fSX, fSY, fSW, fSH, fEX, fEY, fEW, fEH)
                         If fHit = 1 Then
                             'アイテム取得
                             EMPlay(hSItem, 1)
