@@ -732,11 +732,11 @@ Public Class Enemy
         Dim vVY As Double
 
         'ショット
-        Dim tmp As Double = ShotAtan2(vX, vY)
+        Dim TargetAngle As Double = ShotAtan2(vX, vY)
         Dim i As Integer
         EMPlay(hSShotGun, 1)
         For i = 0 To 19
-            a = tmp + 0.314 * i
+            a = TargetAngle + 0.314 * i
             vVX = AngleToVX2(a, BALLETSPEED_SLOW + Speed_Plus())
             vVY = AngleToVY2(a, BALLETSPEED_SLOW + Speed_Plus())
             vBalletID = GetBalletID()

@@ -291,7 +291,7 @@ Module HitCheckModule
         Dim fRESULT As Integer
         Dim fEX, fEY, fER As Double
         Dim fSX, fSY, fSR As Double
-        Dim fSpeed As Double
+        Dim fRadius As Double
         Dim fAngle, fBalSpeed As Double
         Dim fX2, fY2, fDX, fDY As Double
         fRESULT = 0
@@ -309,31 +309,31 @@ Module HitCheckModule
         fDX = Math.Abs(fEX - fSX)
         fDY = Math.Abs(fEY - fSY)
         'ここから当たり判定
-        fSpeed = fER + fSR
+        fRadius = fER + fSR
         fAngle = oBallet(pBal).Angle
         fBalSpeed = oBallet(pBal).Speed
         ' At speed 8 or less the sweep is skipped, because consecutive positions already lie
         ' within the combined radius of 8.
-        If fBalSpeed > fSpeed Then
+        If fBalSpeed > fRadius Then
             fX2 = fSX + Math.Cos(fAngle + PI) * fBalSpeed
             fY2 = fSY + Math.Sin(fAngle + PI) * fBalSpeed
             ' Fast bullets are swept: start one frame's travel behind the current centre, since
             ' Angle + PI points backwards, then step forward by 8 and test each sample. A bullet
             ' moving more than 8 per frame then can't jump over the ship. Example: speed 20 gives
             ' samples at 20 and 12 behind the current centre.
-            For I As Double = 0 To fBalSpeed / fSpeed - 1
+            For I As Double = 0 To fBalSpeed / fRadius - 1
                 Dim fX, fY As Double
                 fX = fX2 - fEX
                 fY = fY2 - fEY
-                If fX * fX + fY * fY < fSpeed * fSpeed Then
+                If fX * fX + fY * fY < fRadius * fRadius Then
                     fRESULT = 1
                 End If
-                fX2 += Math.Cos(fAngle) * fSpeed
-                fY2 += Math.Sin(fAngle) * fSpeed
+                fX2 += Math.Cos(fAngle) * fRadius
+                fY2 += Math.Sin(fAngle) * fRadius
             Next
         End If
         ' The current centre is always tested as well, since the sweep samples stop short of it.
-        If fDX * fDX + fDY * fDY < fSpeed * fSpeed Then
+        If fDX * fDX + fDY * fDY < fRadius * fRadius Then
             fRESULT = 1
         End If
         Return fRESULT

@@ -450,18 +450,18 @@ Module MainModule
     ' ステージクリアの処理
     '
     Sub StageClear()
-        Dim i As Integer, rate1 As Double, rate2 As Integer, rate3 As Integer, rate4 As Integer, tStick As Integer
+        Dim i As Integer, tHitRate As Double, tHitBonus As Integer, tShield As Integer, tShieldBonus As Integer, tStick As Integer
 
         DxLibDLL.DX.SetDrawBright(&HFF, &HFF, &HFF)
 
-        ' rate1 is the percentage of entered enemies shot down. For example, 30 of 40 gives 75,
-        ' and rate2 becomes 22500. vEnemyEntry must be above zero here.
-        rate1 = vEnemyHitDown / vEnemyEntry * 100
-        rate2 = CInt(rate1 * 300)
-        rate3 = CInt(oFighter.Shield)
-        rate4 = rate3 * 2000
-        Dim rate5 = CInt(oFighter.Bomb)
-        Dim rate6 = rate5 * 2000
+        ' tHitRate is the percentage of entered enemies shot down. For example, 30 of 40 gives 75,
+        ' and tHitBonus becomes 22500. vEnemyEntry must be above zero here.
+        tHitRate = vEnemyHitDown / vEnemyEntry * 100
+        tHitBonus = CInt(tHitRate * 300)
+        tShield = oFighter.Shield
+        tShieldBonus = tShield * 2000
+        Dim tBomb = CInt(oFighter.Bomb)
+        Dim tBombBonus = tBomb * 2000
         EMStop(hSBossBGM)
         EMStop(hSLastBossBGM)
 
@@ -480,12 +480,12 @@ Module MainModule
 
             EDraw(160, 0, hClear, DFALSE)
 
-            Dim cnt = Format(rate1, "000") & "%x300=" & Format(rate2, "00000")
-            EWrite(320, 130, cnt, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
-            cnt = Format(rate3, "0") & "x2000=" & Format(rate4, "00000")
-            EWrite(320, 164, cnt, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
-            cnt = Format(rate5, "0") & "x2000=" & Format(rate6, "00000")
-            EWrite(320, 203, cnt, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
+            Dim tLine = Format(tHitRate, "000") & "%x300=" & Format(tHitBonus, "00000")
+            EWrite(320, 130, tLine, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
+            tLine = Format(tShield, "0") & "x2000=" & Format(tShieldBonus, "00000")
+            EWrite(320, 164, tLine, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
+            tLine = Format(tBomb, "0") & "x2000=" & Format(tBombBonus, "00000")
+            EWrite(320, 203, tLine, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
             'ゲームの情報描画
             DrawInfo()
 
@@ -502,7 +502,7 @@ Module MainModule
         Next i
         ' The bonus is added once, whether the screen timed out or was skipped. pRate defaults to
         ' 0, so no multiplier applies, but the call still counts toward vScoreCnt.
-        ScoreGain(rate2 + rate4 + rate6)
+        ScoreGain(tHitBonus + tShieldBonus + tBombBonus)
         EMStop(hSResult)
         vStage += 1
         vBossEntry = 0
@@ -525,16 +525,16 @@ Module MainModule
         EMStop(hSResult)
         EMPlay(hSStaffRoll, DxLibDLL.DX.DX_PLAYTYPE_LOOP)
         Dim i = 0
-        Dim rate1 As Integer
-        Dim rate2 As Integer
+        Dim tBright As Integer
+        Dim tFade As Integer
         Do
             Dim tTme As Integer
             tTme = DxLibDLL.DX.GetNowCount()
-            If rate2 = 1 Then
-                DxLibDLL.DX.SetDrawBright(rate1, rate1, rate1)
-                rate1 = rate1 - 1
-                If rate1 <= 0 Then
-                    rate2 = 0
+            If tFade = 1 Then
+                DxLibDLL.DX.SetDrawBright(tBright, tBright, tBright)
+                tBright = tBright - 1
+                If tBright <= 0 Then
+                    tFade = 0
                     cnt += 1
                     DxLibDLL.DX.SetDrawBright(255, 255, 255)
                     ' cnt is checked before drawing, so index 7 is never read.
@@ -552,12 +552,12 @@ Module MainModule
                 EEnd()
                 End
             End If
-            If rate2 = 0 Then
+            If tFade = 0 Then
                 i = i + 1
                 If (i >= 60 * 3) Then
                     i = 0
-                    rate2 = 1
-                    rate1 = 255
+                    tFade = 1
+                    tBright = 255
                 End If
             End If
         Loop
