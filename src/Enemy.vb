@@ -244,12 +244,12 @@ Public Class Enemy
         End If
         ' The boss is kept between X 160 and 480 - Width. It is clamped back inside and its
         ' direction reversed on touching either bound.
-        If X <= 160 Then				'移動範囲キーープ
-            X = 160
+        If X <= SCREEN_X Then				'移動範囲キーープ
+            X = SCREEN_X
             fVX *= -1
         End If
-        If X + Width >= 480 Then
-            X = 480 - Width
+        If X + Width >= SCREEN_X + SCREEN_W Then
+            X = SCREEN_X + SCREEN_W - Width
             fVX *= -1
         End If
     End Sub
@@ -262,12 +262,12 @@ Public Class Enemy
             End If
             fVY = 0
         End If
-        If X <= 160 Then				'移動範囲キーープ
-            X = 160
+        If X <= SCREEN_X Then				'移動範囲キーープ
+            X = SCREEN_X
             fVX *= -1
         End If
-        If X + Width >= 480 Then
-            X = 480 - Width
+        If X + Width >= SCREEN_X + SCREEN_W Then
+            X = SCREEN_X + SCREEN_W - Width
             fVX *= -1
         End If
     End Sub

@@ -269,7 +269,7 @@ Module MainModule
             EClear()
 
             'タイトル
-            EDraw(160, 0, hTitle, DFALSE)
+            EDraw(SCREEN_X, SCREEN_Y, hTitle, DFALSE)
             DrawScore()
             EFlip()
 
@@ -400,7 +400,7 @@ Module MainModule
             'クリア
             EClear()
 
-            EDraw(160, 0, hOver, DFALSE)
+            EDraw(SCREEN_X, SCREEN_Y, hOver, DFALSE)
 
             'ゲームの情報描画
             DrawInfo()
@@ -478,7 +478,7 @@ Module MainModule
             'クリア
             EClear()
 
-            EDraw(160, 0, hClear, DFALSE)
+            EDraw(SCREEN_X, SCREEN_Y, hClear, DFALSE)
 
             Dim tLine = Format(tHitRate, "000") & "%x300=" & Format(tHitBonus, "00000")
             EWrite(320, 130, tLine, DxLibDLL.DX.GetColor(&HFF, &HFF, &HFF))
@@ -542,7 +542,7 @@ Module MainModule
                 End If
             End If
             EClear()
-            EDraw(160, 0, hAllClear(cnt), DFALSE)
+            EDraw(SCREEN_X, SCREEN_Y, hAllClear(cnt), DFALSE)
             EFlip()
             ' The wait ends at 17 whole milliseconds.
             Do While DxLibDLL.DX.GetNowCount() - tTme <= 1000 / 60
