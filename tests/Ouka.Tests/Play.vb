@@ -29,6 +29,6 @@ Module Play
 
     ''' <summary>A bullet standing still on the fighter's centre.</summary>
     Sub BulletOnFighter()
-        oBallet(0) = New Ballet(0, oFighter.X + 8, oFighter.Y + 8, 0, 0, 0)
+        oBallet(0) = New Ballet(BALLET_NORMAL, oFighter.X + 8, oFighter.Y + 8, 0, 0, 0)
     End Sub
 End Module

@@ -19,7 +19,7 @@ Public Class StageTests
     <Fact>
     Public Sub EnemyBulletOnFighterCostsAShieldAndFlyingBulletsLeaveTheField()
         BulletOnFighter()
-        oBallet(1) = New Ballet(0, 300, 462, 0, 4, Math.PI / 2)
+        oBallet(1) = New Ballet(BALLET_NORMAL, 300, 462, 0, 4, Math.PI / 2)
         Frames(1)
         Assert.Equal(2, oFighter.Shield)
         Assert.Equal(1, oFighter.Invisible)
@@ -65,7 +65,7 @@ Public Class StageTests
     <Fact>
     Public Sub BombClearsBulletsAndSmallEnemiesForASecond()
         oEnemy(0) = New Enemy(ENEMY_HELI, 300, 100)
-        oBallet(0) = New Ballet(0, 200, 200, 0, 0, 0)
+        oBallet(0) = New Ballet(BALLET_NORMAL, 200, 200, 0, 0, 0)
         oBomb = New BombEffect()
         Frames(5)
         Assert.Null(oBallet(0))
